@@ -244,7 +244,7 @@ Public Class SynchAdmin
         Me.txtAuthorizationKey.DataBindings.Add("Text", Me.bsLaptopInitialization, "AuthorizationKey", True)
         ' The visibility bindings are added after the Text bindings, so each key box ends up with
         ' two bindings. SetControls and btnRegenerate_Click check for both before reading either.
-        Me.txtActivationCode.DataBindings.Add("visible", Me.bsSynchGroup, "ValidGroup", True)
+        Me.txtActivationCode.DataBindings.Add("Visible", Me.bsSynchGroup, "ValidGroup", True)
         Me.txtAuthorizationKey.DataBindings.Add("Visible", Me.bsSynchGroup, "ValidNDTGroup", True)
         ' OnPropertyChanged writes each keystroke to the data source, not only on validation.
         Me.txtFamilyId.DataBindings.Add("Text", Me.bsLaptopInitialization, "FFFamilyIDDisplay", True, DataSourceUpdateMode.OnPropertyChanged, Nothing, "###0")

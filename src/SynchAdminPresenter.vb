@@ -246,6 +246,48 @@ Public Class SynchAdminPresenter
 
     End Sub
 
+    ''' <summary>
+    ''' Saves the changes, when the Save task runs or CheckAndSave asks for it. The current group is
+    ''' validated first, and a new group claims the location that Validate found for it in
+    ''' cSyncGroupList. The screen is then reloaded and stays on the saved group.
+    ''' </summary>
+    ''' <returns>True when the changes are stored; False when validation fails, which stops navigation and closing</returns>
+    ''' <remarks></remarks>
+    Public Overrides Function Save() As Boolean
+        Dim currentGroup As cSyncGroup = View.CurrentBoundItem
+        Dim ffLocalAgencyId As Short
+        Dim ffClinicId As Integer
+        If Not currentGroup Is Nothing Then
+            If Not Validate(currentGroup.isNew, Not currentGroup.isNew, currentGroup.FFLocalAgencyID, currentGroup.FFClinicID, currentGroup) Then
+                Return False
+            End If
+            ffLocalAgencyId = currentGroup.FFLocalAgencyID
+            ffClinicId = If(currentGroup.FFClinicID, 0)
+            If currentGroup.isNew Then
+                ' The laptop moves to the existing group of the location; the typed computer name
+                ' goes to its synch clinic entry, or the new entry becomes its entry.
+                Dim matchSG As cSyncGroup = Data.cSyncGroupList.First(Function(sg) sg.FFLocalAgencyID = ffLocalAgencyId AndAlso sg.FFClinicID = ffClinicId)
+                matchSG.cLaptopList.AddRange(currentGroup.cLaptopList)
+                Dim newSynchClinic As cSynchClinic = currentGroup.cSynchClinicList(0)
+                If matchSG.cSynchClinicList.Count = 0 Then
+                    newSynchClinic.FFLocalAgencyID = ffLocalAgencyId
+                    newSynchClinic.FFClinicID = ffClinicId
+                    matchSG.cSynchClinicList.Add(newSynchClinic)
+                ElseIf Not currentGroup.Disconnected Then
+                    matchSG.cSynchClinicList(0).NDTComputerNm = newSynchClinic.NDTComputerNm
+                End If
+            End If
+        End If
+
+        Dim entitySynchAdmin As SynchAdminDatasetEntity = _systemAdminService.SaveSynchAdmin(_translator.Translate(Of SynchAdminDatasetEntity)(Data))
+        _synchAdminEntity = _translator.Translate(Of cSynchAdminDatasetEntity)(entitySynchAdmin)
+        Call InitializeDatasetValues()
+        View.BindData(ffLocalAgencyId, ffClinicId)
+        RaiseEvent ShowStatusMessage(Me, New EventArgs(Of String)(String.Join(Environment.NewLine, Data.cServiceMessages)))
+        Return True
+
+    End Function
+
     Public Sub GetAgencyCLinicName(ByVal synchGroup As cSyncGroup)
         ' Nothing is changed when the agency ID is not positive or no matching clinic is loaded.
         ' Without a clinic ID, the name comes from the first clinic of the agency and has no
