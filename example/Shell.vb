@@ -15,7 +15,7 @@ Public Class Shell
     Public ReadOnly MainWorkspace As New Workspace With {.Dock = DockStyle.Fill}
     Public ReadOnly StatusLine As New Label With {.Dock = DockStyle.Bottom, .Height = 20}
     Public ReadOnly ErrorList As New ListBox With {.Dock = DockStyle.Bottom, .Height = 80}
-    Private ReadOnly _rootWorkItem As WorkItem
+    Public ReadOnly RootWorkItem As WorkItem
 
     <EventPublication("Synch Admin", PublicationScope.Global)>
     Public Event SynchAdminClicked As EventHandler
@@ -24,7 +24,7 @@ Public Class Shell
     Public Event CloseClicked As EventHandler(Of EventArgs(Of Boolean))
 
     Public Sub New(<ServiceDependency()> ByVal rootWorkItem As WorkItem)
-        _rootWorkItem = rootWorkItem
+        Me.RootWorkItem = rootWorkItem
         Text = "Synch Admin host"
         ClientSize = New Drawing.Size(820, 660)
         Dim menu As New MenuStrip()
@@ -53,7 +53,7 @@ Public Class Shell
 
     ''' <summary>Runs the Save task that a presenter offers; nothing when none is offered.</summary>
     Public Sub RunSaveTask()
-        _rootWorkItem.Services.Get(Of SaveTask)()?.Run()
+        RootWorkItem.Services.Get(Of SaveTask)()?.Run()
     End Sub
 
     <EventSubscription("StatusUpdate", Thread:=ThreadOption.UserInterface)>
