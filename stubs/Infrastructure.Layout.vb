@@ -224,30 +224,36 @@ Namespace TALMEBEX.Infrastructure.Layout
         Protected Overrides Sub OnLoad(ByVal e As EventArgs)
             MyBase.OnLoad(e)
             SetSecurity()
-            RelayItemChanges(Me, New HashSet(Of BindingSource))
+            Dim bindings As New List(Of Binding)
+            CollectBindings(Me, bindings)
+            For Each sourceBindings In bindings.Where(Function(b) TypeOf b.DataSource Is BindingSource).GroupBy(Function(b) DirectCast(b.DataSource, BindingSource))
+                FollowCurrentRow(sourceBindings.Key, sourceBindings.ToList())
+            Next
+        End Sub
+
+        Private Shared Sub CollectBindings(ByVal parent As Windows.Forms.Control, ByVal bindings As List(Of Binding))
+            For Each child As Windows.Forms.Control In parent.Controls
+                bindings.AddRange(child.DataBindings.Cast(Of Binding)())
+                CollectBindings(child, bindings)
+            Next
         End Sub
 
         ''' <summary>
-        ''' Turns a property change of each bound source's current row into ListChanged(ItemChanged),
-        ''' as .NET's BindingSource does and Mono's does not.
+        ''' Does for a bound source what .NET's binding does and Mono's does not: a property change of
+        ''' the current row raises ListChanged(ItemChanged), and a source without rows shows empty text.
         ''' </summary>
-        Private Sub RelayItemChanges(ByVal parent As Windows.Forms.Control, ByVal relayed As HashSet(Of BindingSource))
-            For Each child As Windows.Forms.Control In parent.Controls
-                For Each binding As Binding In child.DataBindings
-                    Dim source As BindingSource = TryCast(binding.DataSource, BindingSource)
-                    If source Is Nothing OrElse Not relayed.Add(source) Then Continue For
-                    Dim current As INotifyPropertyChanged = Nothing
-                    Dim relay As PropertyChangedEventHandler = Sub() source.ResetCurrentItem()
-                    Dim follow As EventHandler = Sub()
-                                                     If current IsNot Nothing Then RemoveHandler current.PropertyChanged, relay
-                                                     current = TryCast(source.Current, INotifyPropertyChanged)
-                                                     If current IsNot Nothing Then AddHandler current.PropertyChanged, relay
-                                                 End Sub
-                    AddHandler source.CurrentChanged, follow
-                    follow(source, EventArgs.Empty)
-                Next
-                RelayItemChanges(child, relayed)
-            Next
+        Private Shared Sub FollowCurrentRow(ByVal source As BindingSource, ByVal bindings As List(Of Binding))
+            Dim current As INotifyPropertyChanged = Nothing
+            Dim relay As PropertyChangedEventHandler = Sub() source.ResetCurrentItem()
+            Dim follow As EventHandler = Sub()
+                                             If current IsNot Nothing Then RemoveHandler current.PropertyChanged, relay
+                                             current = If(source.Position >= 0 AndAlso source.Position < source.Count, TryCast(source.Current, INotifyPropertyChanged), Nothing)
+                                             If current IsNot Nothing Then AddHandler current.PropertyChanged, relay
+                                             If source.Count = 0 Then bindings.Where(Function(b) b.PropertyName = "Text").ToList().ForEach(Sub(b) b.Control.Text = String.Empty)
+                                         End Sub
+            AddHandler source.CurrentChanged, follow
+            AddHandler source.ListChanged, Sub() follow(source, EventArgs.Empty)
+            follow(source, EventArgs.Empty)
         End Sub
 
         Protected Overridable Sub SetSecurity()
