@@ -182,14 +182,15 @@ Public Class SynchAdmin
     ''' <summary>
     ''' Rebinds and moves to the row matching the given agency and clinic. Comparing with a Nothing
     ''' clinic ID gives Nothing, which If treats as False, so a row without a clinic never matches.
-    ''' If no row matches, the position stays where ResetCurrent left it.
+    ''' If no row matches, the position stays where the rebinding left it. Adding and editing end
+    ''' before the rebinding, so the saved rows are not validated as new ones.
     ''' </summary>
     Public Sub BindData(ByVal ffLocalAgencyId As Short, ByVal ffClinicId As Integer?) Implements ISynchAdmin.BindData
         Dim counter As Integer
+        Me.NavigatorControl.ResetCurrent()
         Me.bsSynchGroup.DataSource = Me._presenter.Data.FilteredList
         Me.bsSynchGroup.ResetBindings(False)
         Me.NavigatorControl.Refresh()
-        Me.NavigatorControl.ResetCurrent()
         Me.NavigatorControl.EnableNavigation = True
         If Me._presenter.Data.FilteredList.Count > 0 Then
             Me.NavigatorControl.NavigatorEditIsEnabled = True

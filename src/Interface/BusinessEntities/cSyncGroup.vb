@@ -62,7 +62,7 @@ Namespace [Interface].BusinessEntities
             End Set
         End Property
 
-        Public Property AgencyClinicName As String
+        Public Property AgencyClinicName As String = String.Empty
         Public Property InformationDesc As String
         Public Property ValidGroup As Boolean
         Public Property HasLaptop As Boolean
