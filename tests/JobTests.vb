@@ -103,29 +103,38 @@ Public Class JobTests
         End Using
     End Sub
 
+    ''' <summary>Adds a claim of the location, fills it and saves it from the menu.</summary>
+    Friend Shared Function ClaimAndSave(ByVal screen As OpenScreen, ByVal agency As Short, ByVal clinic As Integer?) As SyncGroup
+        screen.Click("Add")
+        screen.Choose("cboLocalAgency", agency)
+        If clinic.HasValue Then screen.Choose("cboClinic", clinic.Value)
+        screen.Type("txtScheduleOffset", "60")
+        screen.Type("txtComputerName", "NDT-NEW")
+        For Each box In {"txtFamilyId", "txtMemberId", "txtFINumber", "txtErrorNumber"}
+            screen.Type(box, "700")
+        Next
+        screen.Menu("Save")
+        Return screen.Shell.RootWorkItem.Services.Get(Of ISystemAdminProxyService)().GetSynchAdmin().SyncGroupList.Single(Function(sg) sg.FFLocalAgencyID = agency AndAlso sg.FFClinicID = If(clinic, 0))
+    End Function
+
     <Fact()>
     Public Sub SavingAClaimStoresItAndStaysOnIt()
         Using screen As New OpenScreen()
-            screen.Click("Add")
-            screen.Choose("cboLocalAgency", CShort(12))
-            screen.Choose("cboClinic", 2)
-            screen.Type("txtScheduleOffset", "60")
-            screen.Type("txtComputerName", "NDT-OAK2")
-            For Each box In {"txtFamilyId", "txtMemberId", "txtFINumber", "txtErrorNumber"}
-                screen.Type(box, "700")
-            Next
             Dim before As Date = Date.UtcNow
-            screen.Menu("Save")
+            Dim stored As SyncGroup = ClaimAndSave(screen, 15, Nothing)
             Assert.Equal("Synch Admin saved: 3 record(s) stored.", screen.Shell.StatusLine.Text)
-            Assert.Equal("12 Riverside County/2 Oak Grove", screen.Navigator.cboNavigator.Text)
+            Assert.Equal("15 Lakeview District", screen.Navigator.cboNavigator.Text)
             Assert.True(screen.Find(Of TextBox)("txtScheduleOffset").ReadOnly)
-            Dim stored As SyncGroup = screen.Shell.RootWorkItem.Services.Get(Of ISystemAdminProxyService)().GetSynchAdmin().SyncGroupList.Single(Function(sg) sg.FFLocalAgencyID = 12 AndAlso sg.FFClinicID = 2)
-            Assert.Equal(New Guid("50000000-0000-0000-0000-000000001202"), stored.ID)
+            Assert.True(screen.Find(Of TextBox)("txtActivationCode").Visible)
+            Assert.Empty(screen.Messages)
+            Assert.Equal(New Guid("50000000-0000-0000-0000-000000001500"), stored.ID)
             Assert.Equal(60, stored.LaptopList.Single().ScheduleOffset)
             Assert.Equal(700, stored.LaptopList.Single().LaptopInitializationList.Single().FFErrorID)
-            Assert.Equal("NDT-OAK2", stored.SynchClinicList.Single().NDTComputerNm)
-            Assert.Equal(New Guid("e0000000-0000-0000-0000-000000000001"), stored.SynchClinicList.Single().ModifyStfpID)
-            Assert.InRange(stored.SynchClinicList.Single().ModifyDt, before, Date.UtcNow)
+            Dim entry As SynchClinic = stored.SynchClinicList.Single()
+            Assert.Equal({"NDT-NEW", "15/0"}, {entry.NDTComputerNm, entry.FFLocalAgencyID & "/" & entry.FFClinicID})
+            Dim signedIn As New Guid("e0000000-0000-0000-0000-000000000001")
+            Assert.Equal({signedIn, signedIn}, {entry.InsertStfpID, entry.ModifyStfpID})
+            Assert.InRange(entry.InsertDt, before, Date.UtcNow)
         End Using
     End Sub
 

@@ -61,6 +61,19 @@ Public Class RuleTests
     End Sub
 
     <Fact()>
+    Public Sub AClaimKeepsTheSynchClinicEntryOfItsLocation()
+        Using screen As New OpenScreen()
+            Dim before As Date = Date.UtcNow
+            Dim entry As SynchClinic = JobTests.ClaimAndSave(screen, 12, 2).SynchClinicList.Single()
+            Assert.Equal(New Guid("5c000000-0000-0000-0000-000000001202"), entry.ID)
+            Assert.Equal("NDT-NEW", entry.NDTComputerNm)
+            Assert.Equal(New Guid("e0000000-0000-0000-0000-000000000002"), entry.InsertStfpID)
+            Assert.InRange(entry.ModifyDt, before, Date.UtcNow)
+            Assert.Equal("12 Riverside County/2 Oak Grove", screen.Navigator.cboNavigator.Text)
+        End Using
+    End Sub
+
+    <Fact()>
     Public Sub ActiveUnsetLocationsLeaveOutClaimedDisconnectedAndInactiveOnes()
         Using screen As New OpenScreen()
             Dim offered = Function() screen.Presenter.GetActiveUnsetLACLinic().Select(Function(agency) agency.FFLocalAgencyID & ":" &
