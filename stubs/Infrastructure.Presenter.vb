@@ -27,14 +27,9 @@ Namespace TALMEBEX.Infrastructure.Interface
     Public Class SaveTask
         Private ReadOnly _save As Func(Of Boolean)
 
-        Public Sub New(ByVal name As String, ByVal text As String, ByVal save As Func(Of Boolean))
-            Me.Name = name
-            Me.Text = text
+        Public Sub New(ByVal save As Func(Of Boolean))
             _save = save
         End Sub
-
-        Public ReadOnly Property Name As String
-        Public ReadOnly Property Text As String
 
         Public Function Run() As Boolean
             Return _save()
@@ -68,8 +63,9 @@ Namespace TALMEBEX.Infrastructure.Interface
             Return True
         End Function
 
+        ''' <summary>Offers the Save task; the stand-in shell's one Save command runs it, whatever its name and text.</summary>
         Protected Sub AddSaveTask(ByVal name As String, ByVal text As String)
-            _saveTask = New SaveTask(name, text, AddressOf Save)
+            _saveTask = New SaveTask(AddressOf Save)
             WorkItem.RootWorkItem.Services.Add(Of SaveTask)(_saveTask)
         End Sub
 

@@ -41,7 +41,6 @@ End Namespace
 
 Namespace TALMEBEX.SystemParameterController.Interface.BusinessEntities
     Public Class cSystemParameter
-        Public Property Name As String
         Public Property PairMin As Decimal
         Public Property PairMax As Decimal
     End Class
@@ -153,7 +152,7 @@ Namespace TALMEBEX.SystemParameterController.Services
         Public Function GetSystemParameter(ByVal name As String) As cSystemParameter Implements ISystemParameterService.GetSystemParameter
             Dim parameter As XElement = _parameters.FirstOrDefault(Function(p) p.@Name = name)
             If parameter Is Nothing Then Return Nothing
-            Return New cSystemParameter With {.Name = name,
+            Return New cSystemParameter With {
                 .PairMin = Xml.XmlConvert.ToDecimal(parameter.@PairMin), .PairMax = Xml.XmlConvert.ToDecimal(parameter.@PairMax)}
         End Function
     End Class

@@ -92,7 +92,7 @@ Public Class RuleTests
 
         Public Function GetSystemParameter(ByVal name As String) As cSystemParameter Implements ISystemParameterService.GetSystemParameter
             Reads += 1
-            Return New cSystemParameter With {.Name = name, .PairMin = 1D, .PairMax = 2.5D}
+            Return New cSystemParameter With {.PairMin = 1D, .PairMax = 2.5D}
         End Function
     End Class
 
