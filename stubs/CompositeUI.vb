@@ -145,7 +145,6 @@ Namespace Microsoft.Practices.CompositeUI
 
     Public Class WorkItemCollection
         Private ReadOnly _owner As WorkItem
-        Private ReadOnly _items As New List(Of WorkItem)
 
         Friend Sub New(ByVal owner As WorkItem)
             _owner = owner
@@ -153,7 +152,6 @@ Namespace Microsoft.Practices.CompositeUI
 
         Public Function AddNew(Of T As {WorkItem, New})() As T
             Dim child As New T()
-            _items.Add(child)
             child.Attach(_owner)
             Return child
         End Function
