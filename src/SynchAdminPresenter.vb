@@ -247,14 +247,14 @@ Public Class SynchAdminPresenter
     End Sub
 
     ''' <summary>
-    ''' Saves the changes, when the Save task runs or CheckAndSave asks for it. The current group is
-    ''' validated first, and a new group claims the location that Validate found for it in
-    ''' cSyncGroupList. The screen is then reloaded and stays on the saved group.
+    ''' Saves the changes, when the Save task runs or CheckAndSave asks for it. The group being added,
+    ''' else the current group, is validated first, and a new group claims the location that Validate
+    ''' found for it in cSyncGroupList. The screen is then reloaded and stays on the saved group.
     ''' </summary>
     ''' <returns>True when the changes are stored; False when validation fails, which stops navigation and closing</returns>
     ''' <remarks></remarks>
     Public Overrides Function Save() As Boolean
-        Dim currentGroup As cSyncGroup = View.CurrentBoundItem
+        Dim currentGroup As cSyncGroup = If(Data.FilteredList.FirstOrDefault(Function(sg) sg.isNew), View.CurrentBoundItem)
         Dim ffLocalAgencyId As Short
         Dim ffClinicId As Integer
         If Not currentGroup Is Nothing Then

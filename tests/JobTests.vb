@@ -103,8 +103,8 @@ Public Class JobTests
         End Using
     End Sub
 
-    ''' <summary>Adds a claim of the location, fills it and saves it from the menu.</summary>
-    Friend Shared Function ClaimAndSave(ByVal screen As OpenScreen, ByVal agency As Short, ByVal clinic As Integer?) As SyncGroup
+    ''' <summary>Adds a claim of the location, fills it, moves to another group when one is named, and saves it from the menu.</summary>
+    Friend Shared Function ClaimAndSave(ByVal screen As OpenScreen, ByVal agency As Short, ByVal clinic As Integer?, Optional ByVal moveTo As String = Nothing) As SyncGroup
         screen.Click("Add")
         screen.Choose("cboLocalAgency", agency)
         If clinic.HasValue Then screen.Choose("cboClinic", clinic.Value)
@@ -113,6 +113,7 @@ Public Class JobTests
         For Each box In {"txtFamilyId", "txtMemberId", "txtFINumber", "txtErrorNumber"}
             screen.Type(box, "700")
         Next
+        If moveTo IsNot Nothing Then screen.MoveTo(moveTo)
         screen.Menu("Save")
         Return screen.Shell.RootWorkItem.Services.Get(Of ISystemAdminProxyService)().GetSynchAdmin().SyncGroupList.Single(Function(sg) sg.FFLocalAgencyID = agency AndAlso sg.FFClinicID = If(clinic, 0))
     End Function
@@ -135,6 +136,9 @@ Public Class JobTests
             Dim signedIn As New Guid("e0000000-0000-0000-0000-000000000001")
             Assert.Equal({signedIn, signedIn}, {entry.InsertStfpID, entry.ModifyStfpID})
             Assert.InRange(entry.InsertDt, before, Date.UtcNow)
+            ' A claim is stored when the user has moved to another group before saving.
+            Assert.Single(ClaimAndSave(screen, 12, 2, "15 Lakeview District/1 Harbor").LaptopList)
+            Assert.Equal("12 Riverside County/2 Oak Grove", screen.Navigator.cboNavigator.Text)
         End Using
     End Sub
 
