@@ -254,6 +254,8 @@ Public Class SynchAdminPresenter
     ''' <returns>True when the changes are stored; False when validation fails, which stops navigation and closing</returns>
     ''' <remarks></remarks>
     Public Overrides Function Save() As Boolean
+        ' Leaving the box being typed in stores its text in the group, as in CheckAndSave.
+        View.SetFocus()
         Dim currentGroup As cSyncGroup = If(Data.FilteredList.FirstOrDefault(Function(sg) sg.isNew), View.CurrentBoundItem)
         Dim ffLocalAgencyId As Short
         Dim ffClinicId As Integer

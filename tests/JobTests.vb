@@ -139,6 +139,11 @@ Public Class JobTests
             ' A claim is stored when the user has moved to another group before saving.
             Assert.Single(ClaimAndSave(screen, 12, 2, "15 Lakeview District/1 Harbor").LaptopList)
             Assert.Equal("12 Riverside County/2 Oak Grove", screen.Navigator.cboNavigator.Text)
+            ' What is typed in the box that the user has not left is saved too.
+            screen.Click("Edit")
+            screen.Find(Of TextBox)("txtScheduleOffset").Text = "75"
+            screen.Menu("Save")
+            Assert.Equal(75, screen.Shell.RootWorkItem.Services.Get(Of ISystemAdminProxyService)().GetSynchAdmin().SyncGroupList.Single(Function(sg) sg.FFLocalAgencyID = 12 AndAlso sg.FFClinicID = 2).LaptopList.Single().ScheduleOffset)
         End Using
     End Sub
 
