@@ -115,7 +115,12 @@ Public Class JobTests
         Next
         If moveTo IsNot Nothing Then screen.MoveTo(moveTo)
         screen.Menu("Save")
-        Return screen.Shell.RootWorkItem.Services.Get(Of ISystemAdminProxyService)().GetSynchAdmin().SyncGroupList.Single(Function(sg) sg.FFLocalAgencyID = agency AndAlso sg.FFClinicID = If(clinic, 0))
+        Return StoredGroup(screen, agency, If(clinic, 0))
+    End Function
+
+    ''' <summary>The group of the location as the system admin service holds it.</summary>
+    Private Shared Function StoredGroup(ByVal screen As OpenScreen, ByVal agency As Short, ByVal clinic As Integer) As SyncGroup
+        Return screen.Shell.RootWorkItem.Services.Get(Of ISystemAdminProxyService)().GetSynchAdmin().SyncGroupList.Single(Function(sg) sg.FFLocalAgencyID = agency AndAlso sg.FFClinicID = clinic)
     End Function
 
     <Fact()>
@@ -143,7 +148,7 @@ Public Class JobTests
             screen.Click("Edit")
             screen.Find(Of TextBox)("txtScheduleOffset").Text = "75"
             screen.Menu("Save")
-            Assert.Equal(75, screen.Shell.RootWorkItem.Services.Get(Of ISystemAdminProxyService)().GetSynchAdmin().SyncGroupList.Single(Function(sg) sg.FFLocalAgencyID = 12 AndAlso sg.FFClinicID = 2).LaptopList.Single().ScheduleOffset)
+            Assert.Equal(75, StoredGroup(screen, 12, 2).LaptopList.Single().ScheduleOffset)
         End Using
     End Sub
 
