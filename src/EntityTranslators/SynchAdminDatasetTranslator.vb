@@ -58,7 +58,7 @@ Namespace EntityTranslators
         ''' </summary>
         Private Function GetSessionID() As Guid
             Dim result As Guid = Guid.Empty
-            If _sessionId.Equals(Guid.Empty) OrElse _sessionId.Equals(Guid.Empty) Then
+            If _sessionId.Equals(Guid.Empty) Then
                 Dim loginService As ILoginService = New TALMEBEX.LoginController.Services.LoginService
                 result = loginService.GetSessionID()
             Else

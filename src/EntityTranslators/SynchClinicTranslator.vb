@@ -57,7 +57,7 @@ Namespace EntityTranslators
         ''' </summary>
         Private Function GetStfpID() As Guid
             Dim result As Guid = Guid.Empty
-            If _stfpId.Equals(Guid.Empty) OrElse _stfpId.Equals(Guid.Empty) Then
+            If _stfpId.Equals(Guid.Empty) Then
                 Dim loginService As ILoginService = New TALMEBEX.LoginController.Services.LoginService
                 result = loginService.GetStfpID()
             Else
