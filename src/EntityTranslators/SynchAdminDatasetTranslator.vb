@@ -76,9 +76,8 @@ Namespace EntityTranslators
         Protected Overrides Function BusinessToService(ByVal service As IEntityTranslatorService, ByVal value As cSynchAdminDatasetEntity) As SynchAdminDatasetEntity
             Dim synchAdminEntity = New SynchAdminDatasetEntity()
             synchAdminEntity.SessionID = GetSessionID()
-            ' At run time the list must be a List(Of cSyncGroup), or this cast fails.
-            synchAdminEntity.SyncGroupList = service.Translate(Of SyncGroup())(CType(value.cSyncGroupList, List(Of cSyncGroup)).ToArray())
-            synchAdminEntity.SyncGroupDeletedList = service.Translate(Of SyncGroup())(CType(value.cSyncGroupDeletedList, List(Of cSyncGroup)).ToArray())
+            synchAdminEntity.SyncGroupList = service.Translate(Of SyncGroup())(value.cSyncGroupList.ToArray())
+            synchAdminEntity.SyncGroupDeletedList = service.Translate(Of SyncGroup())(value.cSyncGroupDeletedList.ToArray())
 
             Return synchAdminEntity
 
