@@ -175,7 +175,7 @@ Public Class SynchAdminPresenter
                 ' PairMax minus PairMin is multiplied by 60 and rounded by Convert.ToInt32. For
                 ' example, PairMin 1 and PairMax 2.5 give 90. A result ending in exactly .5 rounds
                 ' to the even neighbour.
-                _downloadWindowSpan = Convert.ToInt32(CDec(_SystmeParameterItem.PairMax - _SystmeParameterItem.PairMin) * CDec(60))
+                _downloadWindowSpan = Convert.ToInt32(CDec(_SystmeParameterItem.PairMax - _SystmeParameterItem.PairMin) * 60)
             End If
             Return _downloadWindowSpan
         End Get
@@ -322,7 +322,7 @@ Public Class SynchAdminPresenter
         For Each thisSyncGroup As cSyncGroup In _synchAdminEntity.cSyncGroupList ' for each claimed client in the database, query the appropriate cLocalAgency object 
             Dim tempFFagencyId As Short
             Dim tempFFclinicId As Integer
-            Dim _theClinicClient As cClinicList
+            Dim laclinic As cClinicList
 
             ' every group record to be displayed is valid since it comes from the database
             thisSyncGroup.ValidGroup = True
@@ -339,17 +339,16 @@ Public Class SynchAdminPresenter
             End If
 
             If thisSyncGroup.FFClinicID IsNot Nothing AndAlso thisSyncGroup.FFClinicID > 0 Then
-                _theClinicClient = _clinicList.Where(Function(clinic) clinic.FFLocalAgencyID = tempFFagencyId AndAlso clinic.FFClinicID = tempFFclinicId).FirstOrDefault
+                laclinic = _clinicList.Where(Function(clinic) clinic.FFLocalAgencyID = tempFFagencyId AndAlso clinic.FFClinicID = tempFFclinicId).FirstOrDefault
             Else
                 ' A group without a clinic ID is an agency-level group and is always marked
                 ' Disconnected. It is matched to the first clinic of its agency only to fill LA_ID
                 ' and the agency name.
                 thisSyncGroup.Disconnected = True
-                _theClinicClient = _clinicList.Where(Function(clinic) clinic.FFLocalAgencyID = tempFFagencyId).FirstOrDefault
+                laclinic = _clinicList.Where(Function(clinic) clinic.FFLocalAgencyID = tempFFagencyId).FirstOrDefault
             End If
 
-            Dim laclinic As cClinicList = _theClinicClient
-            If _theClinicClient IsNot Nothing Then
+            If laclinic IsNot Nothing Then
                 If Not thisSyncGroup.Disconnected Then
                     thisSyncGroup.LA_ID = laclinic.LA_ID
                     thisSyncGroup.Cln_ID = laclinic.ID
@@ -385,10 +384,7 @@ Public Class SynchAdminPresenter
 
 
     Public Function CreateNewPlaceholderSyncGroup() As cSyncGroup
-        Dim newPlaceholderSyncGroup As cSyncGroup = New cSyncGroup(True)
-
-
-        Return newPlaceholderSyncGroup
+        Return New cSyncGroup(True)
 
     End Function
 
@@ -597,22 +593,22 @@ Public Class SynchAdminPresenter
                 ' Family, Member, FI or Error number on an existing initialization record is shown
                 ' as message 9067 but never makes Validate return False.
                 If tempSyncInitialization.FamilyIDIsChanged() Then
-                    Dim ErrorMessage As ErrorMessageController.Interface.BusinessEntities.cErrorMessage = errorMessageService.GetErrorMessage(Convert.ToInt32("9067"))
+                    Dim ErrorMessage As ErrorMessageController.Interface.BusinessEntities.cErrorMessage = errorMessageService.GetErrorMessage(9067)
                     ErrorMessage.PublicErrorDc = String.Format(ErrorMessage.PublicErrorDc, "Family IDs")
                     ErrorMessages.Add(ErrorMessage)
                 End If
                 If tempSyncInitialization.MemberIDIsChanged() Then
-                    Dim ErrorMessage As ErrorMessageController.Interface.BusinessEntities.cErrorMessage = errorMessageService.GetErrorMessage(Convert.ToInt32("9067"))
+                    Dim ErrorMessage As ErrorMessageController.Interface.BusinessEntities.cErrorMessage = errorMessageService.GetErrorMessage(9067)
                     ErrorMessage.PublicErrorDc = String.Format(ErrorMessage.PublicErrorDc, "Member IDs")
                     ErrorMessages.Add(ErrorMessage)
                 End If
                 If tempSyncInitialization.FINumberIsChanged() Then
-                    Dim ErrorMessage As ErrorMessageController.Interface.BusinessEntities.cErrorMessage = errorMessageService.GetErrorMessage(Convert.ToInt32("9067"))
+                    Dim ErrorMessage As ErrorMessageController.Interface.BusinessEntities.cErrorMessage = errorMessageService.GetErrorMessage(9067)
                     ErrorMessage.PublicErrorDc = String.Format(ErrorMessage.PublicErrorDc, "FI Numbers")
                     ErrorMessages.Add(ErrorMessage)
                 End If
                 If tempSyncInitialization.ErrorNumberIsChanged() Then
-                    Dim ErrorMessage As ErrorMessageController.Interface.BusinessEntities.cErrorMessage = errorMessageService.GetErrorMessage(Convert.ToInt32("9067"))
+                    Dim ErrorMessage As ErrorMessageController.Interface.BusinessEntities.cErrorMessage = errorMessageService.GetErrorMessage(9067)
                     ErrorMessage.PublicErrorDc = String.Format(ErrorMessage.PublicErrorDc, "Error Numbers")
                     ErrorMessages.Add(ErrorMessage)
                 End If
@@ -717,8 +713,7 @@ Public Class SynchAdminPresenter
         RemoveSystemMessage()
         ' dispose the view to release the memory
         Dim _viewdispose As IDisposable = TryCast(View, IDisposable)
-        If _viewdispose Is Nothing Then
-        Else
+        If _viewdispose IsNot Nothing Then
             ' Only a view that implements IDisposable is disposed. The presenter itself is
             ' disposed last, after the save task and messages have been removed.
             _viewdispose.Dispose()
