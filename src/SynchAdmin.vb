@@ -256,11 +256,11 @@ Public Class SynchAdmin
     End Sub
     ''' <summary>
     ''' Each combo gets two lists: the full agency list from GetLocalAgency and the one from
-    ''' GetActiveUnsetLACLinic.
+    ''' GetActiveUnsetLAClinic.
     ''' </summary>
     Public Sub BindAgency()
         Me.bsLocalAgency.DataSource = _presenter.GetLocalAgency
-        Me.bsFilteredAgency.DataSource = _presenter.GetActiveUnsetLACLinic
+        Me.bsFilteredAgency.DataSource = _presenter.GetActiveUnsetLAClinic
         Me.cboLocalAgency.DisplayMember = "LocalAgency_FFID_Name"
         Me.cboLocalAgency.ValueMember = "FFLocalAgencyID"
         Me.cboLocalAgency.MyList = Me.bsLocalAgency
@@ -331,7 +331,7 @@ Public Class SynchAdmin
     ''' a placeholder sync group and makes the panel editable.
     ''' </summary>
     Private Sub bsSynchGroup_AddingNew(ByVal sender As Object, ByVal e As AddingNewEventArgs) Handles bsSynchGroup.AddingNew, bsLaptop.AddingNew, bsLaptopInitialization.AddingNew
-        Me.bsFilteredAgency.DataSource = _presenter.GetActiveUnsetLACLinic
+        Me.bsFilteredAgency.DataSource = _presenter.GetActiveUnsetLAClinic
         e.NewObject = Me._presenter.CreateNewPlaceholderSyncGroup()
         Call Me.MakeReadOnly(False)
     End Sub
@@ -380,9 +380,9 @@ Public Class SynchAdmin
             If Me.txtAuthorizationKey.DataBindings.Count > 1 Then
                 Me.txtAuthorizationKey.DataBindings("Visible").ReadValue()
             End If
-            ' GetAgencyCLinicName is called only for a row whose ValidGroup is True.
+            ' GetAgencyClinicName is called only for a row whose ValidGroup is True.
             If Not Me.CurrentBoundItem Is Nothing AndAlso Me.CurrentBoundItem.ValidGroup Then
-                Me._presenter.GetAgencyCLinicName(Me.CurrentBoundItem)
+                Me._presenter.GetAgencyClinicName(Me.CurrentBoundItem)
             End If
             If Not Me.CurrentBoundItem Is Nothing Then
                 Dim agencyClinicName As String

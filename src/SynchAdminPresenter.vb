@@ -80,14 +80,14 @@ Public Class SynchAdminPresenter
         Get
             ' get local agencies
             _agencyList = _codeLocalAgencyService.GetLocalAgencies(True)
-            ' _activeAgencyList is refreshed only here, so GetActiveUnsetLACLinic sees an empty
+            ' _activeAgencyList is refreshed only here, so GetActiveUnsetLAClinic sees an empty
             ' list until this property has been read.
             _activeAgencyList = _codeLocalAgencyService.GetLocalAgencies(False, True)
             Return _agencyList
         End Get
     End Property
 
-    Public Function GetActiveUnsetLACLinic() As ClientList(Of cLocalAgency)
+    Public Function GetActiveUnsetLAClinic() As ClientList(Of cLocalAgency)
         ' remove all clinics based on their status
         Dim _newAgencyList As New ClientList(Of cLocalAgency)
         Dim _newClinicList As cClinicList
@@ -171,11 +171,11 @@ Public Class SynchAdminPresenter
             ' Nothing for an Integer is 0, so 0 doubles as "not yet loaded". A span that works out
             ' to 0 is read from the parameter service again on every call.
             If _downloadWindowSpan = Nothing Then
-                Dim _SystmeParameterItem As SystemParameterController.Interface.BusinessEntities.cSystemParameter = _systemParamService.GetSystemParameter("Batch.Synch.DownloadWindowSpan")
+                Dim _SystemParameterItem As SystemParameterController.Interface.BusinessEntities.cSystemParameter = _systemParamService.GetSystemParameter("Batch.Synch.DownloadWindowSpan")
                 ' PairMax minus PairMin is multiplied by 60 and rounded by Convert.ToInt32. For
                 ' example, PairMin 1 and PairMax 2.5 give 90. A result ending in exactly .5 rounds
                 ' to the even neighbour.
-                _downloadWindowSpan = Convert.ToInt32(CDec(_SystmeParameterItem.PairMax - _SystmeParameterItem.PairMin) * 60)
+                _downloadWindowSpan = Convert.ToInt32(CDec(_SystemParameterItem.PairMax - _SystemParameterItem.PairMin) * 60)
             End If
             Return _downloadWindowSpan
         End Get
@@ -290,7 +290,7 @@ Public Class SynchAdminPresenter
 
     End Function
 
-    Public Sub GetAgencyCLinicName(ByVal synchGroup As cSyncGroup)
+    Public Sub GetAgencyClinicName(ByVal synchGroup As cSyncGroup)
         ' Nothing is changed when the agency ID is not positive or no matching clinic is loaded.
         ' Without a clinic ID, the name comes from the first clinic of the agency and has no
         ' "/clinic" part.
@@ -333,7 +333,7 @@ Public Class SynchAdminPresenter
             ' add locations with valid laptops to Filtered List
             If thisSyncGroup.cLaptopList IsNot Nothing AndAlso thisSyncGroup.cLaptopList.Count > 0 Then
                 thisSyncGroup.HasLaptop = True
-                ' Only groups with at least one laptop enter FilteredList. GetActiveUnsetLACLinic,
+                ' Only groups with at least one laptop enter FilteredList. GetActiveUnsetLAClinic,
                 ' Validate and CheckAndSave treat that list as the set of claimed locations.
                 Data.FilteredList.Add(thisSyncGroup)
             End If

@@ -76,7 +76,7 @@ Public Class RuleTests
     <Fact()>
     Public Sub ActiveUnsetLocationsLeaveOutClaimedDisconnectedAndInactiveOnes()
         Using screen As New OpenScreen()
-            Dim offered = Function() screen.Presenter.GetActiveUnsetLACLinic().Select(Function(agency) agency.FFLocalAgencyID & ":" &
+            Dim offered = Function() screen.Presenter.GetActiveUnsetLAClinic().Select(Function(agency) agency.FFLocalAgencyID & ":" &
                                      String.Join(",", agency.cClinicListList.Select(Function(clinic) clinic.FFClinicID))).ToArray()
             Assert.Equal({"12:0,2", "15:0,2", "0:0"}, offered())
             screen.Presenter.Data.FilteredList.Add(New cSyncGroup With {.FFLocalAgencyID = 12, .FFClinicID = 2})
